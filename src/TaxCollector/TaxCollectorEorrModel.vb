@@ -1,0 +1,13 @@
+Namespace TaxCollector
+    ''' <summary>
+    ''' One error entry: numeric code, error text and description.
+    ''' </summary>
+    Public Class TaxCollectorEorrModel
+    Public Sub New()
+        MyBase.New
+    End Sub
+    Property Code As Integer
+        Property Erorr As String
+        Property Description As String
+    End Class
+End Namespace

@@ -10,7 +10,7 @@ Imports Org.BouncyCastle.Crypto.Modes
 Imports Org.BouncyCastle.Crypto.Parameters
 Imports Org.BouncyCastle.OpenSsl
 Imports Org.BouncyCastle.Security
-Imports Tax_Collector_App.JsonHelper
+Imports Tax_Collector_App.TaxCollector.JsonHelper
 
 Namespace TaxCollector
     Public Class TaxCollectorHelper

@@ -1,0 +1,18 @@
+Imports System.Reflection
+Imports Tax_Collector_App
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Points the program's database at db/db.mdb beside the tests (under the test host the program's
+''' start folder is the SDK's) and removes it, so that the next use makes it anew from db.sql.
+''' </summary>
+Public Module Database
+    Public Sub Reset()
+        Dim file = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "db", "db.mdb")
+        Runtime.CompilerServices.RuntimeHelpers.RunClassConstructor(GetType(OleDb).TypeHandle)
+        GetType(OleDb).GetField("myConnectionString", BindingFlags.NonPublic Or BindingFlags.Static).
+            SetValue(Nothing, "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & file & ";Persist Security Info=False")
+        IO.File.Delete(file)
+    End Sub
+End Module

@@ -39,6 +39,24 @@ Namespace My
                 Return defaultInstance
             End Get
         End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("https://tp.tax.gov.ir/req/")>  _
+        Public ReadOnly Property TaxServerUrl() As String
+            Get
+                Return CType(Me("TaxServerUrl"),String)
+            End Get
+        End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("https://sandboxrc.tax.gov.ir/req/")>  _
+        Public ReadOnly Property TaxServerSandboxUrl() As String
+            Get
+                Return CType(Me("TaxServerSandboxUrl"),String)
+            End Get
+        End Property
     End Class
 End Namespace
 

@@ -47,13 +47,17 @@ Namespace TaxCollector
 
         ''' <summary>
         ''' userName is sent as fiscalId and as the GET_TOKEN username. privateKey is the PEM text
-        ''' that SignData reads on every call.
+        ''' that SignData reads on every call. url is the settings' sandbox flag: True takes the
+        ''' sandbox address, else the production one, both from My.Settings.
         ''' </summary>
         Public Sub New(UserName As String, PrivateKey As String, url As String, Optional isSelf As Boolean = True)
             Me.userName = UserName
             Me.privateKey = PrivateKey
-            Me.baseUrl = "https://sandboxrc.tax.gov.ir/req/"
-            Me.baseUrl = "https://tp.tax.gov.ir/req/"
+            If CBool(url) Then
+                Me.baseUrl = My.Settings.TaxServerSandboxUrl
+            Else
+                Me.baseUrl = My.Settings.TaxServerUrl
+            End If
             If isSelf Then
                 Me.baseUrl &= "api/self-tsp/"
             Else

@@ -1,0 +1,48 @@
+Imports System.IO
+Imports Org.BouncyCastle.Crypto
+Imports Org.BouncyCastle.Crypto.Generators
+Imports Org.BouncyCastle.OpenSsl
+Imports Org.BouncyCastle.Security
+Imports Tax_Collector_App
+
+Public Class SendTests
+    Private Shared Sub Send(file As String)
+        Dim form As New NewInvoiceFrm()
+        form.Show()
+        Ui.Part(Of TextBox)(form, "selectedFilePathTxt").Text = Workplace.Invoice(file)
+        Ui.Click(form, "button1_Click")
+        Ui.PumpUntil(Function() Ui.Messages.Count > 0)
+    End Sub
+
+    <Fact>
+    Public Sub AnInvoiceWithoutTaxIdIsSentAndStoredWaitingWithTheServersReferenceNumber()
+        Ui.Run(Sub()
+                   Workplace.Prepare()
+                   Send("invoice-1001.json")
+
+                   Dim stored = New InvoiceBl().GetAll().Single()
+                   Assert.Equal("Wating", stored.Status)
+                   Assert.EndsWith(Environment.NewLine & stored.ReferenceNumber, Ui.Messages.Single())
+                   ' The file has no tax ID, so the program made one from the memory ID, date and serial 1001.
+                   Assert.Matches("^A11216[0-9A-F]{5}00000003E9[0-9]$", stored.TaxId)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub WithAnotherPrivateKeyTheServersRefusalIsShownAndNothingIsStored()
+        Dim generator As New RsaKeyPairGenerator()
+        generator.Init(New KeyGenerationParameters(New SecureRandom(), 2048))
+        Dim otherKey As New StringWriter()
+        Dim pem As New PemWriter(otherKey)
+        pem.WriteObject(New Pkcs8Generator(generator.GenerateKeyPair().Private))
+        pem.Writer.Flush()
+
+        Ui.Run(Sub()
+                   Workplace.Prepare(otherKey.ToString())
+                   Send("invoice-1001.json")
+
+                   Assert.Equal({"امضای درخواست معتبر نیست"}, Ui.Messages)
+                   Assert.Empty(New InvoiceBl().GetAll())
+               End Sub)
+    End Sub
+End Class

@@ -56,7 +56,7 @@ Partial Class InvoiceListFrm
         Me.dataGrd.AllowUserToDeleteRows = False
         Me.dataGrd.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.Fill
         Me.dataGrd.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
-        Me.dataGrd.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.Column6, Me.Column1, Me.Column2, Me.Column5, Me.Column4})
+        Me.dataGrd.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.Column1, Me.Column2, Me.Column5, Me.Column4, Me.Column6})
         Me.dataGrd.Dock = System.Windows.Forms.DockStyle.Fill
         Me.dataGrd.Location = New System.Drawing.Point(0, 0)
         Me.dataGrd.MultiSelect = False

@@ -45,4 +45,21 @@ Public Class SendTests
                    Assert.Empty(New InvoiceBl().GetAll())
                End Sub)
     End Sub
+
+    <Fact>
+    Public Sub SendingTheFolderSendsAndStoresEveryJsonFileInIt()
+        Ui.Run(Sub()
+                   Workplace.Prepare()
+                   Dim form As New NewInvoiceFrm()
+                   form.Show()
+                   Ui.Click(form, "Button4_Click")
+                   Ui.PumpUntil(Function() Ui.Messages.Count = 2)
+
+                   Dim stored = New InvoiceBl().GetAll()
+                   Assert.Equal({"A1121604FCC00000003E94", "A1121604FCC00000003EA2"}, stored.Select(Function(i) i.TaxId).OrderBy(Function(t) t))
+                   Assert.All(stored, Sub(i) Assert.Equal("Wating", i.Status))
+                   Assert.Equal(Ui.Messages.Select(Function(m) m.Split({Environment.NewLine}, StringSplitOptions.None).Last()).OrderBy(Function(r) r),
+                                stored.Select(Function(i) i.ReferenceNumber).OrderBy(Function(r) r))
+               End Sub)
+    End Sub
 End Class

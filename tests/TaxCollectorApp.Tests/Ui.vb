@@ -9,13 +9,16 @@ Public Module Ui
     Private ReadOnly Work As New Concurrent.BlockingCollection(Of Action)
     Private ReadOnly UiThread As Thread = StartUiThread()
     Public ReadOnly Messages As New List(Of String)
+    Private ReadOnly Seen As New HashSet(Of Form)
+    ''' <summary>Forms for which this answers True are closed, as a person closes a dialog.</summary>
+    Public CloseWhen As Func(Of Form, Boolean) = Function(f) False
 
     Private Function StartUiThread() As Thread
         Dim t As New Thread(
             Sub()
                 SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
                 Dim closer As New System.Windows.Forms.Timer With {.Interval = 50}
-                AddHandler closer.Tick, AddressOf CloseMessageBoxes
+                AddHandler closer.Tick, AddressOf CloseDialogs
                 closer.Start()
                 For Each body In Work.GetConsumingEnumerable()
                     body()
@@ -27,10 +30,15 @@ Public Module Ui
         Return t
     End Function
 
-    Private Sub CloseMessageBoxes(sender As Object, e As EventArgs)
+    Private Sub CloseDialogs(sender As Object, e As EventArgs)
+        ' A box under another one may stay open at the first try, so each tick tries again; its
+        ' text counts once.
         For Each box In Application.OpenForms.Cast(Of Form).Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList()
-            Messages.Add(CStr(box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(box)))
+            If Seen.Add(box) Then Messages.Add(CStr(box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(box)))
             box.Close()
+        Next
+        For Each done In Application.OpenForms.Cast(Of Form).Where(CloseWhen).ToList()
+            done.Close()
         Next
     End Sub
 
@@ -39,6 +47,8 @@ Public Module Ui
         Using done As New ManualResetEventSlim()
             Work.Add(Sub()
                          Messages.Clear()
+                         Seen.Clear()
+                         CloseWhen = Function(f) False
                          Try
                              body()
                          Catch ex As Exception

@@ -14,7 +14,7 @@ server=$!
 trap 'kill "$server" 2>/dev/null || true' EXIT
 
 mkdir -p run "run/d:/json" "run/C:/fs"
-cp -r src/bin/Debug/net48/. run/
+tar -C src/bin/Debug/net48 --exclude=db.mdb -cf - . | tar -C run -xf -
 cp stubs/invoices/*.json "run/d:/json/"
 sed -i -e "s#https://tp.tax.gov.ir/req/#http://127.0.0.1:$port/req/#" \
        -e "s#https://sandboxrc.tax.gov.ir/req/#http://127.0.0.1:$port/sandbox/req/#" run/TaxCollectorApp.exe.config

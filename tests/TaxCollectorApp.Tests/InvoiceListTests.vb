@@ -47,10 +47,7 @@ Public Class InvoiceListTests
     Public Sub TheInquiryOfTheSelectedInvoiceUpdatesItsStatusAndConfirmation()
         Ui.Run(Sub()
                    Workplace.Prepare()
-                   Dim folder As New NewInvoiceFrm()
-                   folder.Show()
-                   Ui.Click(folder, "Button4_Click")
-                   Ui.PumpUntil(Function() Ui.Messages.Count = 2)
+                   SendTests.SendTheFolder()
                    Dim sent = New InvoiceBl().GetAll().Single(Function(i) i.TaxId = "A1121604FCC00000003EA2")
 
                    Dim list As New InvoiceListFrm()
@@ -74,6 +71,10 @@ Public Class InvoiceListTests
                    Assert.Equal("SUCCESS", updated.Status)
                    Assert.EndsWith(updated.ConfirmationReferenceId, Ui.Part(Of Label)(inquiry, "confirmationReferenceNumberLb").Text)
                    Assert.NotEmpty(updated.ConfirmationReferenceId)
+
+                   Dim unknown As New InqueryResualtFrm With {.ReferenceNumberToInquiry = "unknown"}
+                   unknown.Show()
+                   Assert.Equal("اطلاعات صورتحساب یافت نشد", Ui.Messages.Last())
                End Sub)
     End Sub
 End Class

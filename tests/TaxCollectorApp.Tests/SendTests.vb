@@ -4,6 +4,7 @@ Imports Org.BouncyCastle.Crypto.Generators
 Imports Org.BouncyCastle.OpenSsl
 Imports Org.BouncyCastle.Security
 Imports Tax_Collector_App
+Imports Tax_Collector_App.Tax_Collector_App.Models
 
 Public Class SendTests
     Private Shared Sub Send(file As String)
@@ -46,20 +47,51 @@ Public Class SendTests
                End Sub)
     End Sub
 
+    ''' <summary>Sends both sample invoices with the send screen's folder button.</summary>
+    Friend Shared Sub SendTheFolder()
+        Dim form As New NewInvoiceFrm()
+        form.Show()
+        Ui.Click(form, "Button4_Click")
+        Ui.PumpUntil(Function() Ui.Messages.Count = 2)
+    End Sub
+
     <Fact>
     Public Sub SendingTheFolderSendsAndStoresEveryJsonFileInIt()
         Ui.Run(Sub()
                    Workplace.Prepare()
-                   Dim form As New NewInvoiceFrm()
-                   form.Show()
-                   Ui.Click(form, "Button4_Click")
-                   Ui.PumpUntil(Function() Ui.Messages.Count = 2)
+                   SendTheFolder()
 
                    Dim stored = New InvoiceBl().GetAll()
                    Assert.Equal({"A1121604FCC00000003E94", "A1121604FCC00000003EA2"}, stored.Select(Function(i) i.TaxId).OrderBy(Function(t) t))
                    Assert.All(stored, Sub(i) Assert.Equal("Wating", i.Status))
                    Assert.Equal(Ui.Messages.Select(Function(m) m.Split({Environment.NewLine}, StringSplitOptions.None).Last()).OrderBy(Function(r) r),
                                 stored.Select(Function(i) i.ReferenceNumber).OrderBy(Function(r) r))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub EachMissingInputGivesItsMessageAndNothingIsSent()
+        Ui.Run(Sub()
+                   Workplace.Prepare()
+                   Database.Reset()
+                   Dim form As New NewInvoiceFrm()
+                   form.Show()
+                   Dim chosen = Ui.Part(Of TextBox)(form, "selectedFilePathTxt")
+
+                   Ui.Click(form, "button1_Click")
+                   chosen.Text = Workplace.Invoice("invoice-1001.json")
+                   Ui.Click(form, "button1_Click")
+                   Dim settings As New SettingBl()
+                   settings.Add(New Setting With {.UserName = "", .PrivateKey = TaxServers.SampleKey})
+                   Ui.Click(form, "button1_Click")
+                   settings.Edit(New Setting With {.UserName = TaxServers.SampleMemoryId, .PrivateKey = TaxServers.SampleKey})
+                   File.WriteAllText(Workplace.Invoice("broken.json"), "{""header"": ")
+                   chosen.Text = Workplace.Invoice("broken.json")
+                   Ui.Click(form, "button1_Click")
+
+                   Assert.Equal({"لطفا فایل صورتحساب را جهت ارسال انتخاب نمایید", "کلید خصوصی را وارد تنظیمات نرم افزار نمایید",
+                                 "نام کاربری خود را وارد تنظیمات نرم افزار نمایید", "فایل انتخاب شده قابل پردازش نیست"}, Ui.Messages)
+                   Assert.Empty(New InvoiceBl().GetAll())
                End Sub)
     End Sub
 End Class

@@ -23,4 +23,23 @@ Public Class StartTests
                    Assert.True(stored.GetOne().IsSandBox)
                End Sub)
     End Sub
+
+    <Fact>
+    Public Sub ExitEndsTheProgram()
+        Database.Reset()
+        Dim app As New Global.Tax_Collector_App.My.MyApplication()
+        Dim program As New Threading.Thread(Sub() app.Run({}))
+        program.SetApartmentState(Threading.ApartmentState.STA)
+        program.Start()
+        Dim mainForm = GetType(WindowsFormsApplicationBase).GetProperty("MainForm", BindingFlags.NonPublic Or BindingFlags.Instance)
+        Dim main As Form = Nothing
+        For waited = 1 To 300
+            main = CType(mainForm.GetValue(app), Form)
+            If main IsNot Nothing AndAlso main.IsHandleCreated AndAlso main.Visible Then Exit For
+            Threading.Thread.Sleep(100)
+        Next
+
+        main.Invoke(Sub() Ui.Click(main, "button12_Click"))
+        Assert.True(program.Join(TimeSpan.FromSeconds(30)))
+    End Sub
 End Class

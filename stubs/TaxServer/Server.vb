@@ -113,7 +113,8 @@ Public Class Server
             signers = {taxpayer}
         End If
         Dim signature = body("signature")?.Value(Of String)()
-        Dim signer = signers.FirstOrDefault(Function(t) SignedTexts(body, header).Any(Function(text) Verifies(text, signature, t)))
+        Dim texts = SignedTexts(body, header)
+        Dim signer = signers.FirstOrDefault(Function(t) texts.Any(Function(text) Verifies(text, signature, t)))
         If signer Is Nothing Then Return Refusal("signature.packet.in")
 
         Select Case callName

@@ -1,5 +1,6 @@
 Imports System.Reflection
 Imports Tax_Collector_App
+Imports Tax_Collector_App.Tax_Collector_App.Models
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
@@ -15,4 +16,9 @@ Public Module Database
             SetValue(Nothing, "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & file & ";Persist Security Info=False")
         IO.File.Delete(file)
     End Sub
+
+    ''' <summary>The stored invoices after the database's first row, which db.sql makes.</summary>
+    Public Function Invoices() As IEnumerable(Of Invoice)
+        Return New InvoiceBl().GetAll().Skip(1)
+    End Function
 End Module

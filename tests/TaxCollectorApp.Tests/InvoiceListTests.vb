@@ -12,11 +12,29 @@ Public Class InvoiceListTests
     End Function
 
     <Fact>
+    Public Sub OnANewDatabaseTheListOpensAndShowsTheFirstInvoiceSent()
+        Ui.Run(Sub()
+                   Workplace.Prepare()
+                   Dim empty As New InvoiceListFrm()
+                   empty.Show()
+                   Ui.PumpUntil(Function() Not empty.Timer1.Enabled)
+
+                   SendTests.Send("invoice-1001.json")
+                   Dim sent = Database.Invoices().Single()
+                   Dim list As New InvoiceListFrm()
+                   list.Show()
+                   Ui.PumpUntil(Function() list.ComboBox2.Items.Count > 0)
+
+                   Dim row = list.dataGrd.Rows.Cast(Of DataGridViewRow)().Single(Function(r) CStr(r.Cells(1).Value) = sent.ReferenceNumber)
+                   Assert.True(row.Visible AndAlso row.Height > 1)
+                   Assert.Equal({"0001001"}, list.ComboBox2.Items.Cast(Of String)())
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub TheListFiltersTheClientsInvoicesByStatusReferenceNumberAndInvoiceNumber()
         Ui.Run(Sub()
                    Workplace.Prepare()
-                   ' The list keeps its first row apart and never filters it.
-                   Store("ref-0000-first", "SUCCESS", "A1121604FCC00000003E8F")
                    Store("ref-1001-a", "SUCCESS", "A1121604FCC00000003E94")
                    Store("ref-1002-b", "FAILED", "A1121604FCC00000003EA2")
                    Store("ref-1003-c", "SUCCESS", "A1121604FCC00000003EB1")

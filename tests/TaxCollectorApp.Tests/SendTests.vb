@@ -7,7 +7,7 @@ Imports Tax_Collector_App
 Imports Tax_Collector_App.Tax_Collector_App.Models
 
 Public Class SendTests
-    Private Shared Sub Send(file As String)
+    Friend Shared Sub Send(file As String)
         Dim form As New NewInvoiceFrm()
         form.Show()
         Ui.Part(Of TextBox)(form, "selectedFilePathTxt").Text = Workplace.Invoice(file)
@@ -21,7 +21,7 @@ Public Class SendTests
                    Workplace.Prepare()
                    Send("invoice-1001.json")
 
-                   Dim stored = New InvoiceBl().GetAll().Single()
+                   Dim stored = Database.Invoices().Single()
                    Assert.Equal("Wating", stored.Status)
                    Assert.EndsWith(Environment.NewLine & stored.ReferenceNumber, Ui.Messages.Single())
                    ' The file has no tax ID, so the program made one from the memory ID, date and serial 1001.
@@ -43,7 +43,7 @@ Public Class SendTests
                    Send("invoice-1001.json")
 
                    Assert.Equal({"امضای درخواست معتبر نیست"}, Ui.Messages)
-                   Assert.Empty(New InvoiceBl().GetAll())
+                   Assert.Empty(Database.Invoices())
                End Sub)
     End Sub
 
@@ -61,7 +61,7 @@ Public Class SendTests
                    Workplace.Prepare()
                    SendTheFolder()
 
-                   Dim stored = New InvoiceBl().GetAll()
+                   Dim stored = Database.Invoices()
                    Assert.Equal({"A1121604FCC00000003E94", "A1121604FCC00000003EA2"}, stored.Select(Function(i) i.TaxId).OrderBy(Function(t) t))
                    Assert.All(stored, Sub(i) Assert.Equal("Wating", i.Status))
                    Assert.Equal(Ui.Messages.Select(Function(m) m.Split({Environment.NewLine}, StringSplitOptions.None).Last()).OrderBy(Function(r) r),
@@ -91,7 +91,7 @@ Public Class SendTests
 
                    Assert.Equal({"لطفا فایل صورتحساب را جهت ارسال انتخاب نمایید", "کلید خصوصی را وارد تنظیمات نرم افزار نمایید",
                                  "نام کاربری خود را وارد تنظیمات نرم افزار نمایید", "فایل انتخاب شده قابل پردازش نیست"}, Ui.Messages)
-                   Assert.Empty(New InvoiceBl().GetAll())
+                   Assert.Empty(Database.Invoices())
                End Sub)
     End Sub
 End Class

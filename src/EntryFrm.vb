@@ -2,16 +2,19 @@ Public Class EntryFrm
     Private Sub button6_Click(sender As Object, e As EventArgs) Handles button6.Click
         Dim t As New SettingFrm
         t.ShowDialog()
+        t.Dispose()
     End Sub
 
     Private Sub button9_Click(sender As Object, e As EventArgs) Handles button9.Click
         Dim t As New NewInvoiceFrm
         t.ShowDialog()
+        t.Dispose()
     End Sub
 
     Private Sub button1_Click(sender As Object, e As EventArgs) Handles button1.Click
         Dim t As New InvoiceListFrm
         t.ShowDialog()
+        t.Dispose()
     End Sub
 
     Private Sub button12_Click(sender As Object, e As EventArgs) Handles button12.Click

@@ -28,6 +28,7 @@ Public Class InvoiceListFrm
         invoiceListFrmInstance.ReferenceNumberToInquiry =
 dataGrd.SelectedRows(0).Cells(1).Value.ToString
         invoiceListFrmInstance.ShowDialog()
+        invoiceListFrmInstance.Dispose()
         ShowList()
         NewInvoiceFrm.button3_Click(Me, e)
 

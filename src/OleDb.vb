@@ -12,23 +12,24 @@ Public Class OleDb
     ''' </summary>
     Public Shared Function ExecuteNonQuery(ByVal query As String, ByVal parameters As Dictionary(Of String, Object)) As Boolean
         Try
-            Dim objConnection As New OleDbConnection
-            objConnection.ConnectionString = myConnectionString
-            objConnection.Open()
-            Dim objCommand As OleDbCommand
-            objCommand = objConnection.CreateCommand()
-            objCommand.CommandText = query
-            If parameters IsNot Nothing Then
-                ' OLE DB binds parameters by position, not by name. The dictionary's order must
-                ' match the placeholders in the query.
-                For Each parameter As Object In parameters
-                    objCommand.Parameters.AddWithValue(parameter.Key, parameter.Value)
-                Next
-            End If
+            Using objConnection As New OleDbConnection
+                objConnection.ConnectionString = myConnectionString
+                objConnection.Open()
+                Dim objCommand As OleDbCommand
+                objCommand = objConnection.CreateCommand()
+                objCommand.CommandText = query
+                If parameters IsNot Nothing Then
+                    ' OLE DB binds parameters by position, not by name. The dictionary's order must
+                    ' match the placeholders in the query.
+                    For Each parameter As Object In parameters
+                        objCommand.Parameters.AddWithValue(parameter.Key, parameter.Value)
+                    Next
+                End If
 
-            objCommand.ExecuteNonQuery()
+                objCommand.ExecuteNonQuery()
 
-            Return True
+                Return True
+            End Using
         Catch ex As Exception
             Return False
         End Try
@@ -40,27 +41,28 @@ Public Class OleDb
     ''' </summary>
     Public Shared Function ExecuteReader(ByVal query As String, ByVal parameters As Dictionary(Of String, Object)) As DataTable
         Try
-            Dim objConnection As New OleDbConnection
-            objConnection.ConnectionString = myConnectionString
-            objConnection.Open()
+            Using objConnection As New OleDbConnection
+                objConnection.ConnectionString = myConnectionString
+                objConnection.Open()
 
-            Dim objCommand As OleDbCommand
-            objCommand = objConnection.CreateCommand()
-            objCommand.CommandText = query
+                Dim objCommand As OleDbCommand
+                objCommand = objConnection.CreateCommand()
+                objCommand.CommandText = query
 
-            If parameters IsNot Nothing Then
-                For Each parameter As Object In parameters
-                    objCommand.Parameters.AddWithValue(parameter.Key, parameter.Value)
-                Next
-            End If
+                If parameters IsNot Nothing Then
+                    For Each parameter As Object In parameters
+                        objCommand.Parameters.AddWithValue(parameter.Key, parameter.Value)
+                    Next
+                End If
 
-            ' CloseConnection ties the connection to the reader, so the connection closes once the
-            ' reader does.
-            Dim dataReader As OleDbDataReader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
-            Dim dt = New DataTable()
-            dt.Load(dataReader)
+                ' CloseConnection ties the connection to the reader, so the connection closes once the
+                ' reader does.
+                Dim dataReader As OleDbDataReader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
+                Dim dt = New DataTable()
+                dt.Load(dataReader)
 
-            Return dt
+                Return dt
+            End Using
         Catch ex As Exception
             Return Nothing
         End Try

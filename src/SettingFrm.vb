@@ -113,19 +113,25 @@ S:
         ' Edits the row GetOne returns, or adds a new one when there is none.
         Dim bl = New SettingBl()
         Dim sr = New Setting()
+        Dim saved As Boolean
         sr = bl.GetOne()
         If sr IsNot Nothing Then
             sr.IsSandBox = isSandBox.Checked
             sr.PrivateKey = privateKeyTxt.Text
             sr.UserName = userNameTxt.Text
-            bl.Edit(sr)
+            saved = bl.Edit(sr)
         Else
 
             sr = New Setting()
             sr.IsSandBox = isSandBox.Checked
             sr.PrivateKey = privateKeyTxt.Text
             sr.UserName = userNameTxt.Text
-            bl.Add(sr)
+            saved = bl.Add(sr)
+        End If
+        ' A failed write is told and keeps the screen open with what was entered.
+        If Not saved Then
+            MsgBox("تنظیمات ذخیره نشد")
+            Exit Sub
         End If
         Me.Close()
     End Sub

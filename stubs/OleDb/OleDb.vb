@@ -10,6 +10,7 @@ Imports Mono.Data.Sqlite
 Namespace Global.System.Data.OleDb
 
     Public Class OleDbConnection
+        Implements IDisposable
         Public Property ConnectionString As String
         Friend Sqlite As SqliteConnection
 
@@ -30,6 +31,10 @@ Namespace Global.System.Data.OleDb
         Public Function CreateCommand() As OleDbCommand
             Return New OleDbCommand(Me)
         End Function
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Sqlite?.Dispose()
+        End Sub
     End Class
 
     Public Class OleDbCommand

@@ -9,16 +9,22 @@ Imports Tax_Collector_App.Tax_Collector_App.Models
 ''' start folder is the SDK's) and removes it, so that the next use makes it anew from db.sql.
 ''' </summary>
 Public Module Database
+    Public ReadOnly FilePath As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "db", "db.mdb")
+
     Public Sub Reset()
-        Dim file = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "db", "db.mdb")
         Runtime.CompilerServices.RuntimeHelpers.RunClassConstructor(GetType(OleDb).TypeHandle)
         GetType(OleDb).GetField("myConnectionString", BindingFlags.NonPublic Or BindingFlags.Static).
-            SetValue(Nothing, "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & file & ";Persist Security Info=False")
-        IO.File.Delete(file)
+            SetValue(Nothing, "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & FilePath & ";Persist Security Info=False")
+        IO.File.Delete(FilePath)
     End Sub
 
     ''' <summary>The stored invoices after the database's first row, which db.sql makes.</summary>
     Public Function Invoices() As IEnumerable(Of Invoice)
         Return New InvoiceBl().GetAll().Skip(1)
+    End Function
+
+    ''' <summary>How many of this process's open files are the database, as Linux's /proc lists them.</summary>
+    Public Function OpenHandles() As Integer
+        Return IO.Directory.GetFiles("/proc/self/fd").Count(Function(fd) Mono.Unix.UnixPath.TryReadLink(fd) = FilePath)
     End Function
 End Module

@@ -36,4 +36,23 @@ Public Class SettingsTests
                    Assert.True(third.IsDisposed)
                End Sub)
     End Sub
+
+    <Fact>
+    Public Sub ASaveClosesTheDatabaseAgainAndAFailedOneIsToldWithTheScreenLeftOpen()
+        Ui.Run(Sub()
+                   Database.Reset()
+                   Dim first As New SettingFrm()
+                   first.Show()
+                   first.userNameTxt.Text = "CLIENT_ID_01"
+                   first.button2_Click(first, EventArgs.Empty)
+                   Assert.Equal(0, Database.OpenHandles())
+
+                   IO.File.WriteAllText(Database.FilePath, "not a database")
+                   Dim damaged As New SettingFrm()
+                   damaged.Show()
+                   damaged.button2_Click(damaged, EventArgs.Empty)
+                   Assert.Equal({"تنظیمات ذخیره نشد"}, Ui.Messages)
+                   Assert.False(damaged.IsDisposed)
+               End Sub)
+    End Sub
 End Class

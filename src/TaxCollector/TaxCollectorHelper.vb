@@ -949,7 +949,7 @@ Namespace TaxCollector
                 packet.Add("packetType", "INQUIRY_BY_TIME")
                 packet.Add("retry", False)
 
-                Dim data As New JObject(packet)
+                Dim data As New JObject
                 data.Add("time", inTime)
                 packet.Add("data", data)
 
@@ -1016,7 +1016,7 @@ Namespace TaxCollector
                 packet.Add("packetType", "INQUIRY_BY_TIME_RANGE")
                 packet.Add("retry", False)
 
-                Dim data As New JObject(packet)
+                Dim data As New JObject
                 data.Add("startDate", startDate)
                 data.Add("endDate", endDate)
                 packet.Add("data", data)

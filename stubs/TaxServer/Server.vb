@@ -143,10 +143,12 @@ Public Class Server
                                                                                    i.Inquiry("fiscalId").Value(Of String)() = asked("fiscalId").Value(Of String)()),
                                           Nothing, asked("uid"), asked("fiscalId")))))
             Case "sync/INQUIRY_BY_TIME"
+                If Not HasOnly(packet("data"), "time") Then Return Refusal("invalid.json.structure")
                 Dim day As Date
                 If Not Date.TryParse(packet("data")("time").ToString(), day) Then Return Refusal("invalid.format")
                 Return Answer(New JArray(Owned(holder).Where(Function(i) i.Time.Date = day.Date).Select(Function(i) i.Inquiry)))
             Case "sync/INQUIRY_BY_TIME_RANGE"
+                If Not HasOnly(packet("data"), "startDate", "endDate") Then Return Refusal("invalid.json.structure")
                 Dim first, last As Date
                 If Not Date.TryParse(packet("data")("startDate").ToString(), first) OrElse
                    Not Date.TryParse(packet("data")("endDate").ToString(), last) Then Return Refusal("invalid.format")
@@ -292,6 +294,11 @@ Public Class Server
         Dim bytes = Encoding.UTF8.GetBytes(text)
         signer.BlockUpdate(bytes, 0, bytes.Length)
         Return signer.VerifySignature(Convert.FromBase64String(signature))
+    End Function
+
+    ''' <summary>Whether a request's data holds just the fields of its call.</summary>
+    Private Shared Function HasOnly(data As JToken, ParamArray fields As String()) As Boolean
+        Return CType(data, JObject).Properties().Select(Function(p) p.Name).OrderBy(Function(n) n).SequenceEqual(fields.OrderBy(Function(n) n))
     End Function
 
     Private Function Find(field As String, value As String) As JObject

@@ -48,7 +48,8 @@ Namespace TaxCollector
         ''' <summary>
         ''' userName is sent as fiscalId and as the GET_TOKEN username. privateKey is the PEM text
         ''' that SignData reads on every call. url is the settings' sandbox flag: True takes the
-        ''' sandbox address, else the production one, both from My.Settings.
+        ''' sandbox address, else the production one, both from My.Settings. isSelf takes the
+        ''' taxpayer's own API (self-tsp), else a trusted service provider's (tsp).
         ''' </summary>
         Public Sub New(UserName As String, PrivateKey As String, url As String, Optional isSelf As Boolean = True)
             Me.userName = UserName
@@ -61,7 +62,7 @@ Namespace TaxCollector
             If isSelf Then
                 Me.baseUrl &= "api/self-tsp/"
             Else
-                Me.baseUrl &= "api/self-tsp/"
+                Me.baseUrl &= "api/tsp/"
             End If
         End Sub
 

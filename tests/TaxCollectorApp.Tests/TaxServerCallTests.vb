@@ -12,12 +12,15 @@ Public Class TaxServerCallTests
     End Function
 
     <Fact>
-    Public Async Function TheSandboxFlagSendsTheCallsToTheSandboxAddress() As Task
+    Public Async Function TheSandboxFlagAndTheSelfFlagChooseTheServerAddress() As Task
         Dim sandboxToken = (Await Helper(isSandBox:=True).GET_TOKEN()).token
 
         Assert.True((Await Helper(isSandBox:=True).GET_FISCAL_INFORMATION(sandboxToken)).success)
         ' The production server handed out no such token.
         Assert.Equal("توکن نامعتبر است", (Await Helper(isSandBox:=False).GET_FISCAL_INFORMATION(sandboxToken)).erorr)
+        ' A trusted service provider's helper goes to the tsp API, which the stand-in, a self-tsp
+        ' server, does not serve.
+        Assert.Contains("404", (Await New TaxCollectorHelper(TaxServers.SampleMemoryId, TaxServers.SampleKey, False, isSelf:=False).GET_SERVER_INFORMATION()).erorr)
     End Function
 
     <Fact>

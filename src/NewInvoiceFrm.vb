@@ -43,7 +43,7 @@ line1:
         Dim selectedFilePath As DialogResult = openFileDialog1.ShowDialog()
         If selectedFilePath = DialogResult.OK Then
             selectedFilePathTxt.Text = openFileDialog1.FileName
-            TextBox1.Text = filepath
+            TextBox1.Text = openFileDialog1.FileName
             TextBox1.Refresh()
             My.Computer.FileSystem.WriteAllText("C:\fs\anvoice_akhar.txt", Trim(TextBox1.Text), True)
             Dim invoiceModel = Me.jsonToInvoice()

@@ -249,16 +249,17 @@ Namespace TaxCollector
                     .Modulus = publicKeyParam.Modulus.ToByteArrayUnsigned(),
                     .Exponent = publicKeyParam.Exponent.ToByteArrayUnsigned()
                 }
-                Dim RSA As New RSACng()
-                RSA.ImportParameters(rsaParams)
+                Using RSA As New RSACng()
+                    RSA.ImportParameters(rsaParams)
 
-                Dim encrypted = RSA.Encrypt(Encoding.UTF8.GetBytes(stringToBeEncrypted), RSAEncryptionPadding.OaepSHA256)
-                Dim AESSecretKeyEncryptedBase64Encoded = Convert.ToBase64String(encrypted)
-                Return AESSecretKeyEncryptedBase64Encoded
+                    Dim encrypted = RSA.Encrypt(Encoding.UTF8.GetBytes(stringToBeEncrypted), RSAEncryptionPadding.OaepSHA256)
+                    Dim AESSecretKeyEncryptedBase64Encoded = Convert.ToBase64String(encrypted)
+                    Return AESSecretKeyEncryptedBase64Encoded
+                End Using
             Catch
-                ' Any failure returns the literal "error" instead of throwing. ENQUEUE places
-                ' whatever is returned into symmetricKey.
-                Return "error"
+                ' A failure is thrown on, so that the enqueue reports it instead of sending a
+                ' symmetricKey that the server can't read.
+                Throw
             End Try
         End Function
 
@@ -274,13 +275,14 @@ Namespace TaxCollector
             ' pair, or a non-RSA key, fails these casts with InvalidCastException.
             Dim obj As AsymmetricKeyParameter = CType(reader.ReadObject(), AsymmetricKeyParameter)
             Dim rsArams = DotNetUtilities.ToRSAParameters(CType(obj, RsaPrivateCrtKeyParameters))
-            Dim RSA As New RSACryptoServiceProvider
-            RSA.ImportParameters(rsArams)
-            Dim dataToSign = Encoding.UTF8.GetBytes(stringToBeSigned)
+            Using RSA As New RSACryptoServiceProvider
+                RSA.ImportParameters(rsArams)
+                Dim dataToSign = Encoding.UTF8.GetBytes(stringToBeSigned)
 
-            Dim EnvelopedPacketSignature = RSA.SignData(dataToSign, HashAlgorithmName.SHA256, RSASignaturePadding.Pkcs1)
-            Dim EnvelopedPacketSignatureBase64Encoded = Convert.ToBase64String(EnvelopedPacketSignature)
-            Return EnvelopedPacketSignatureBase64Encoded
+                Dim EnvelopedPacketSignature = RSA.SignData(dataToSign, HashAlgorithmName.SHA256, RSASignaturePadding.Pkcs1)
+                Dim EnvelopedPacketSignatureBase64Encoded = Convert.ToBase64String(EnvelopedPacketSignature)
+                Return EnvelopedPacketSignatureBase64Encoded
+            End Using
         End Function
 
 #End Region
@@ -433,17 +435,19 @@ Namespace TaxCollector
         ''' A 256-bit key, so 32 bytes, which makes AesEncrypt use AES-256.
         ''' </summary>
         Private Function GenerateAesSecretKey() As Byte()
-            Dim Aes As Aes = Aes.Create()
-            Aes.KeySize = 256
-            Aes.GenerateKey()
-            Return Aes.Key
+            Using Aes As Aes = Aes.Create()
+                Aes.KeySize = 256
+                Aes.GenerateKey()
+                Return Aes.Key
+            End Using
         End Function
 
         Private Function GenerateIv() As Byte()
             Dim iv As Byte() = New Byte(15) {}
-            Dim rand As RNGCryptoServiceProvider = New RNGCryptoServiceProvider()
-            ' The 16 IV bytes never include a zero byte, because GetNonZeroBytes is used.
-            rand.GetNonZeroBytes(iv)
+            Using rand As RNGCryptoServiceProvider = New RNGCryptoServiceProvider()
+                ' The 16 IV bytes never include a zero byte, because GetNonZeroBytes is used.
+                rand.GetNonZeroBytes(iv)
+            End Using
             Return iv
         End Function
 
@@ -489,7 +493,7 @@ Namespace TaxCollector
                         Dim response As Net.Http.HttpResponseMessage = Await client.SendAsync(request)
                         Dim responseStr As String = Await response.Content.ReadAsStringAsync()
                         If response.StatusCode <> Net.HttpStatusCode.OK Then
-                            Return New TaxCollectorGetServerInformationResponseModel With {.erorr = "ارتباط شبکه ای با سرور سامانه مودیان برقرار نگردید . کد وضیعت " & CType(response.StatusCode, Integer) & CType(CType(response.StatusCode, Integer), String) & Environment.NewLine & responseStr, .success = False}
+                            Return New TaxCollectorGetServerInformationResponseModel With {.erorr = "ارتباط شبکه ای با سرور سامانه مودیان برقرار نگردید . کد وضیعت " & CType(response.StatusCode, Integer) & Environment.NewLine & responseStr, .success = False}
                         End If
 
                         Dim jsnResualt As JObject = JsonConvert.DeserializeObject(Of JObject)(responseStr)
@@ -565,7 +569,7 @@ Namespace TaxCollector
                         Dim response As Net.Http.HttpResponseMessage = Await client.SendAsync(request)
                         Dim responseStr As String = Await response.Content.ReadAsStringAsync()
                         If response.StatusCode <> Net.HttpStatusCode.OK Then
-                            Return New TaxCollectorGetFisicalResponseModel With {.erorr = "ارتباط شبکه ای با سرور سامانه مودیان برقرار نگردید . کد وضیعت " & CType(response.StatusCode, Integer) & CType(CType(response.StatusCode, Integer), String) & Environment.NewLine & responseStr, .success = False}
+                            Return New TaxCollectorGetFisicalResponseModel With {.erorr = "ارتباط شبکه ای با سرور سامانه مودیان برقرار نگردید . کد وضیعت " & CType(response.StatusCode, Integer) & Environment.NewLine & responseStr, .success = False}
                         End If
 
                         Dim jsnResualt As JObject = JsonConvert.DeserializeObject(Of JObject)(responseStr)
@@ -633,7 +637,7 @@ Namespace TaxCollector
                         Dim response As Net.Http.HttpResponseMessage = Await client.SendAsync(request)
                         Dim responseStr As String = Await response.Content.ReadAsStringAsync()
                         If response.StatusCode <> Net.HttpStatusCode.OK Then
-                            Return New TaxCollectorGetTokenResponseModel With {.erorr = "ارتباط شبکه ای با سرور سامانه مودیان برقرار نگردید . کد وضیعت " & CType(response.StatusCode, Integer) & CType(CType(response.StatusCode, Integer), String) & Environment.NewLine & responseStr, .success = False}
+                            Return New TaxCollectorGetTokenResponseModel With {.erorr = "ارتباط شبکه ای با سرور سامانه مودیان برقرار نگردید . کد وضیعت " & CType(response.StatusCode, Integer) & Environment.NewLine & responseStr, .success = False}
                         End If
 
                         Dim jsnResualt As JObject = JsonConvert.DeserializeObject(Of JObject)(responseStr)
@@ -698,7 +702,7 @@ Namespace TaxCollector
                         Dim response As Net.Http.HttpResponseMessage = Await client.SendAsync(request)
                         Dim responseStr As String = Await response.Content.ReadAsStringAsync()
                         If response.StatusCode <> Net.HttpStatusCode.OK Then
-                            Return New TaxCollectorGetServiceStuffListResponseModel With {.erorr = "ارتباط شبکه ای با سرور سامانه مودیان برقرار نگردید . کد وضیعت " & CType(response.StatusCode, Integer) & CType(CType(response.StatusCode, Integer), String) & Environment.NewLine & responseStr, .success = False}
+                            Return New TaxCollectorGetServiceStuffListResponseModel With {.erorr = "ارتباط شبکه ای با سرور سامانه مودیان برقرار نگردید . کد وضیعت " & CType(response.StatusCode, Integer) & Environment.NewLine & responseStr, .success = False}
                         End If
 
                         Dim jsnResualt As JObject = JsonConvert.DeserializeObject(Of JObject)(responseStr)
@@ -769,7 +773,7 @@ Namespace TaxCollector
                         Dim response As Net.Http.HttpResponseMessage = Await client.SendAsync(request)
                         Dim responseStr As String = Await response.Content.ReadAsStringAsync()
                         If response.StatusCode <> Net.HttpStatusCode.OK Then
-                            Return New TaxCollectorGetEconomicCodeInformationResponseModel With {.erorr = "ارتباط شبکه ای با سرور سامانه مودیان برقرار نگردید . کد وضیعت " & CType(response.StatusCode, Integer) & CType(CType(response.StatusCode, Integer), String) & Environment.NewLine & responseStr, .success = False}
+                            Return New TaxCollectorGetEconomicCodeInformationResponseModel With {.erorr = "ارتباط شبکه ای با سرور سامانه مودیان برقرار نگردید . کد وضیعت " & CType(response.StatusCode, Integer) & Environment.NewLine & responseStr, .success = False}
                         End If
 
                         Dim jsnResualt As JObject = JsonConvert.DeserializeObject(Of JObject)(responseStr)
@@ -846,7 +850,7 @@ Namespace TaxCollector
                         Dim response As Net.Http.HttpResponseMessage = Await client.SendAsync(request)
                         Dim responseStr As String = Await response.Content.ReadAsStringAsync()
                         If response.StatusCode <> Net.HttpStatusCode.OK Then
-                            Return New TaxCollectorINQUIRYResponseModel With {.erorr = "ارتباط شبکه ای با سرور سامانه مودیان برقرار نگردید . کد وضیعت " & CType(response.StatusCode, Integer) & CType(CType(response.StatusCode, Integer), String) & Environment.NewLine & responseStr, .success = False}
+                            Return New TaxCollectorINQUIRYResponseModel With {.erorr = "ارتباط شبکه ای با سرور سامانه مودیان برقرار نگردید . کد وضیعت " & CType(response.StatusCode, Integer) & Environment.NewLine & responseStr, .success = False}
                         End If
 
                         Dim jsnResualt As JObject = JsonConvert.DeserializeObject(Of JObject)(CType(String.Copy(responseStr), String))
@@ -913,7 +917,7 @@ Namespace TaxCollector
                         Dim response As Net.Http.HttpResponseMessage = Await client.SendAsync(request)
                         Dim responseStr As String = Await response.Content.ReadAsStringAsync()
                         If response.StatusCode <> Net.HttpStatusCode.OK Then
-                            Return New TaxCollectorINQUIRYResponseModel With {.erorr = "ارتباط شبکه ای با سرور سامانه مودیان برقرار نگردید . کد وضیعت " & CType(response.StatusCode, Integer) & CType(CType(response.StatusCode, Integer), String) & Environment.NewLine & responseStr, .success = False}
+                            Return New TaxCollectorINQUIRYResponseModel With {.erorr = "ارتباط شبکه ای با سرور سامانه مودیان برقرار نگردید . کد وضیعت " & CType(response.StatusCode, Integer) & Environment.NewLine & responseStr, .success = False}
                         End If
 
                         Dim jsnResualt As JObject = JsonConvert.DeserializeObject(Of JObject)(responseStr)
@@ -979,7 +983,7 @@ Namespace TaxCollector
                         Dim response As Net.Http.HttpResponseMessage = Await client.SendAsync(request)
                         Dim responseStr As String = Await response.Content.ReadAsStringAsync()
                         If response.StatusCode <> Net.HttpStatusCode.OK Then
-                            Return New TaxCollectorINQUIRYResponseModel With {.erorr = "ارتباط شبکه ای با سرور سامانه مودیان برقرار نگردید . کد وضیعت " & CType(response.StatusCode, Integer) & CType(CType(response.StatusCode, Integer), String) & Environment.NewLine & responseStr, .success = False}
+                            Return New TaxCollectorINQUIRYResponseModel With {.erorr = "ارتباط شبکه ای با سرور سامانه مودیان برقرار نگردید . کد وضیعت " & CType(response.StatusCode, Integer) & Environment.NewLine & responseStr, .success = False}
                         End If
 
                         Dim jsnResualt As JObject = JsonConvert.DeserializeObject(Of JObject)(responseStr)
@@ -1046,7 +1050,7 @@ Namespace TaxCollector
                         Dim response As Net.Http.HttpResponseMessage = Await client.SendAsync(request)
                         Dim responseStr As String = Await response.Content.ReadAsStringAsync()
                         If response.StatusCode <> Net.HttpStatusCode.OK Then
-                            Return New TaxCollectorINQUIRYResponseModel With {.erorr = "ارتباط شبکه ای با سرور سامانه مودیان برقرار نگردید . کد وضیعت " & CType(response.StatusCode, Integer) & CType(CType(response.StatusCode, Integer), String) & Environment.NewLine & responseStr, .success = False}
+                            Return New TaxCollectorINQUIRYResponseModel With {.erorr = "ارتباط شبکه ای با سرور سامانه مودیان برقرار نگردید . کد وضیعت " & CType(response.StatusCode, Integer) & Environment.NewLine & responseStr, .success = False}
                         End If
 
                         Dim jsnResualt As JObject = JsonConvert.DeserializeObject(Of JObject)(responseStr)
@@ -1150,7 +1154,7 @@ Namespace TaxCollector
                         Dim response As Net.Http.HttpResponseMessage = Await client.SendAsync(request)
                         Dim responseStr As String = Await response.Content.ReadAsStringAsync()
                         If response.StatusCode <> Net.HttpStatusCode.OK Then
-                            Return New TaxCollectorENQUEUEResponseModel With {.erorr = "ارتباط شبکه ای با سرور سامانه مودیان برقرار نگردید . کد وضیعت " & CType(response.StatusCode, Integer) & CType(CType(response.StatusCode, Integer), String) & Environment.NewLine & responseStr, .success = False}
+                            Return New TaxCollectorENQUEUEResponseModel With {.erorr = "ارتباط شبکه ای با سرور سامانه مودیان برقرار نگردید . کد وضیعت " & CType(response.StatusCode, Integer) & Environment.NewLine & responseStr, .success = False}
                         End If
 
                         Dim jsnResualt As JObject = JsonConvert.DeserializeObject(Of JObject)(responseStr)
@@ -1257,7 +1261,7 @@ Namespace TaxCollector
                         Dim responseStr As String = Await response.Content.ReadAsStringAsync()
                         If response.StatusCode <> Net.HttpStatusCode.OK Then
                             Dim erLst As New List(Of TaxCollectorENQUEUEResponseModel)
-                            erLst.Add(New TaxCollectorENQUEUEResponseModel With {.erorr = "ارتباط شبکه ای با سرور سامانه مودیان برقرار نگردید . کد وضیعت " & CType(response.StatusCode, Integer) & CType(CType(response.StatusCode, Integer), String) & Environment.NewLine & responseStr, .success = False})
+                            erLst.Add(New TaxCollectorENQUEUEResponseModel With {.erorr = "ارتباط شبکه ای با سرور سامانه مودیان برقرار نگردید . کد وضیعت " & CType(response.StatusCode, Integer) & Environment.NewLine & responseStr, .success = False})
                             Return erLst
                         End If
 

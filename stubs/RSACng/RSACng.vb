@@ -10,6 +10,7 @@ Imports Org.BouncyCastle.Crypto.Parameters
 Namespace Global.System.Security.Cryptography
 
     Public Class RSACng
+        Implements IDisposable
         Private Key As RsaKeyParameters
 
         Public Sub ImportParameters(parameters As RSAParameters)
@@ -23,5 +24,9 @@ Namespace Global.System.Security.Cryptography
             oaep.Init(True, New ParametersWithRandom(Key, New Org.BouncyCastle.Security.SecureRandom()))
             Return oaep.ProcessBlock(data, 0, data.Length)
         End Function
+
+        ''' <summary>The key is a managed one, with nothing to release.</summary>
+        Public Sub Dispose() Implements IDisposable.Dispose
+        End Sub
     End Class
 End Namespace

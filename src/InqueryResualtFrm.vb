@@ -35,7 +35,7 @@ Public Class InqueryResualtFrm
         End If
 
         Dim referenceNumbers() As String = {ReferenceNumberToInquiry}
-        Dim _TaxCollector As New TaxCollector.TaxCollectorHelper(stt.UserName, stt.PrivateKey, CStr(stt.IsSandBox), True)
+        Dim _TaxCollector As New TaxCollector.TaxCollectorHelper(stt.UserName, stt.PrivateKey, stt.IsSandBox, True)
         ' Cleared before the token request, so a failed request leaves the labels blank instead of
         ' showing the designer captions.
         invoiceStatus.Text = ""

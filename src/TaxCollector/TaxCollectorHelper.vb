@@ -47,14 +47,14 @@ Namespace TaxCollector
 
         ''' <summary>
         ''' userName is sent as fiscalId and as the GET_TOKEN username. privateKey is the PEM text
-        ''' that SignData reads on every call. url is the settings' sandbox flag: True takes the
+        ''' that SignData reads on every call. isSandBox is the settings' sandbox flag: True takes the
         ''' sandbox address, else the production one, both from My.Settings. isSelf takes the
         ''' taxpayer's own API (self-tsp), else a trusted service provider's (tsp).
         ''' </summary>
-        Public Sub New(UserName As String, PrivateKey As String, url As String, Optional isSelf As Boolean = True)
+        Public Sub New(UserName As String, PrivateKey As String, isSandBox As String, Optional isSelf As Boolean = True)
             Me.userName = UserName
             Me.privateKey = PrivateKey
-            If CBool(url) Then
+            If CBool(isSandBox) Then
                 Me.baseUrl = My.Settings.TaxServerSandboxUrl
             Else
                 Me.baseUrl = My.Settings.TaxServerUrl
@@ -91,15 +91,15 @@ Namespace TaxCollector
                         Try
                             ' Only the first array element is read. When both "msg" and "message"
                             ' exist, "message" wins because it is read second.
-                            If CType(jtkItem(0)("msg"), Object) IsNot Nothing Then msg = jtkItem(0)("msg").Value(Of String)
+                            If jtkItem(0)("msg") IsNot Nothing Then msg = jtkItem(0)("msg").Value(Of String)
                         Catch
                         End Try
                         Try
-                            If CType(jtkItem(0)("message"), Object) IsNot Nothing Then msg = jtkItem(0)("message").Value(Of String)
+                            If jtkItem(0)("message") IsNot Nothing Then msg = jtkItem(0)("message").Value(Of String)
                         Catch
                         End Try
                         Try
-                            If CType(jtkItem(0)("code"), Object) IsNot Nothing Then code = jtkItem(0)("code").Value(Of String)
+                            If jtkItem(0)("code") IsNot Nothing Then code = jtkItem(0)("code").Value(Of String)
                         Catch
                         End Try
                         ' Array-form data adds an error only when there is message text. In the
@@ -214,7 +214,7 @@ Namespace TaxCollector
         ''' </summary>
         Private Function XorBlocks(ByVal smallerArray As Byte(), ByVal biggerArray As Byte()) As Byte()
             Dim result = New Byte(biggerArray.Length - 1) {}
-            Dim blockCount As Integer = CType(Math.Ceiling(CType(biggerArray.Length / smallerArray.Length, Double)), Integer)
+            Dim blockCount As Integer = CType(Math.Ceiling(biggerArray.Length / smallerArray.Length), Integer)
             For blockIndex = 0 To blockCount - 1
                 For byteIndex = 0 To smallerArray.Length - 1
                     ' The last block may be partial; this stops before writing past the bigger
@@ -222,7 +222,7 @@ Namespace TaxCollector
                     If (blockIndex * smallerArray.Length + byteIndex) >= biggerArray.Length Then
                         Exit For
                     End If
-                    result((blockIndex * smallerArray.Length) + byteIndex) = CType(smallerArray(byteIndex) Xor biggerArray((blockIndex * smallerArray.Length) + byteIndex), Byte)
+                    result((blockIndex * smallerArray.Length) + byteIndex) = smallerArray(byteIndex) Xor biggerArray((blockIndex * smallerArray.Length) + byteIndex)
                 Next
             Next
             Return result
@@ -268,9 +268,7 @@ Namespace TaxCollector
         ''' are not caught here; they reach the calling action's catch and become its error text.
         ''' </summary>
         Private Function SignData(stringToBeSigned As String) As String
-            Dim privateKeyRead As String = Me.privateKey
-
-            Dim reader As New PemReader(New StringReader(privateKeyRead))
+            Dim reader As New PemReader(New StringReader(Me.privateKey))
             ' ReadObject must yield a single RSA private CRT key. A PEM block that reads as a key
             ' pair, or a non-RSA key, fails these casts with InvalidCastException.
             Dim obj As AsymmetricKeyParameter = CType(reader.ReadObject(), AsymmetricKeyParameter)
@@ -348,10 +346,7 @@ Namespace TaxCollector
             End If
 
 
-            Dim t = New Dictionary(Of String, Object)
-            ' The dictionary created on the line above is replaced at once by the flattened
-            ' result.
-            t = DeserializeAndFlatten(JsonConvert.SerializeObject(x))
+            Dim t = DeserializeAndFlatten(JsonConvert.SerializeObject(x))
             Dim e As StringBuilder = New StringBuilder()
 
             Dim keys As HashSet(Of String) = New HashSet(Of String)(t.Keys)
@@ -853,7 +848,7 @@ Namespace TaxCollector
                             Return New TaxCollectorINQUIRYResponseModel With {.erorr = "ارتباط شبکه ای با سرور سامانه مودیان برقرار نگردید . کد وضیعت " & CType(response.StatusCode, Integer) & Environment.NewLine & responseStr, .success = False}
                         End If
 
-                        Dim jsnResualt As JObject = JsonConvert.DeserializeObject(Of JObject)(CType(String.Copy(responseStr), String))
+                        Dim jsnResualt As JObject = JsonConvert.DeserializeObject(Of JObject)(responseStr)
                         If jsnResualt("result") IsNot Nothing Then
                             Return New TaxCollectorINQUIRYResponseModel With {.erorr = "", .success = True, .result = parseInQuiryResualt(jsnResualt)}
                         Else
@@ -1265,7 +1260,7 @@ Namespace TaxCollector
                             Return erLst
                         End If
 
-                        Dim jsnResualt As JObject = JsonConvert.DeserializeObject(Of JObject)(CType(String.Copy(responseStr), String))
+                        Dim jsnResualt As JObject = JsonConvert.DeserializeObject(Of JObject)(responseStr)
                         Dim lst As New List(Of TaxCollectorENQUEUEResponseModel)
                         If jsnResualt("result") IsNot Nothing Then
                             ' One response entry is added per server result entry, in the server's

@@ -21,7 +21,7 @@ Public Class OleDb
                 If parameters IsNot Nothing Then
                     ' OLE DB binds parameters by position, not by name. The dictionary's order must
                     ' match the placeholders in the query.
-                    For Each parameter As Object In parameters
+                    For Each parameter In parameters
                         objCommand.Parameters.AddWithValue(parameter.Key, parameter.Value)
                     Next
                 End If
@@ -50,7 +50,7 @@ Public Class OleDb
                 objCommand.CommandText = query
 
                 If parameters IsNot Nothing Then
-                    For Each parameter As Object In parameters
+                    For Each parameter In parameters
                         objCommand.Parameters.AddWithValue(parameter.Key, parameter.Value)
                     Next
                 End If

@@ -3,9 +3,6 @@ Namespace TaxCollector
     ''' One error entry: numeric code, error text and description.
     ''' </summary>
     Public Class TaxCollectorEorrModel
-    Public Sub New()
-        MyBase.New
-    End Sub
     Property Code As Integer
         Property Erorr As String
         Property Description As String

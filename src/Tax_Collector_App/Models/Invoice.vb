@@ -3,9 +3,6 @@ Namespace Tax_Collector_App.Models
 ''' Reference and status values for one invoice. Every field is Nothing until set.
 ''' </summary>
 Public Class Invoice
-    Public Sub New()
-        MyBase.New
-    End Sub
    Property UID As String
     Property ReferenceNumber As String
     Property Status As String

@@ -3,9 +3,6 @@ Namespace Tax_Collector_App.Models
 ''' Settings record. IsSandBox defaults to False, and the key is kept as plain text.
 ''' </summary>
 Public Class Setting
-    Public Sub New()
-        MyBase.New
-    End Sub
     Property UserName As String
     Property PrivateKey As String
     Property IsSandBox As Boolean

@@ -40,8 +40,8 @@ line1:
             My.Computer.FileSystem.DeleteFile("C:\fs\anvoice_akhar.txt")
         End If
 
-        Dim selectedFilePath As DialogResult = openFileDialog1.ShowDialog()
-        If selectedFilePath = DialogResult.OK Then
+        Dim openResult As DialogResult = openFileDialog1.ShowDialog()
+        If openResult = DialogResult.OK Then
             selectedFilePathTxt.Text = openFileDialog1.FileName
             TextBox1.Text = openFileDialog1.FileName
             TextBox1.Refresh()
@@ -81,8 +81,8 @@ line1:
     Private Function jsonToInvoice() As TaxCollector.TaxCollectorInvoiceModel
         Dim res As TaxCollector.TaxCollectorInvoiceModel
         Try
-            Dim selectedFilePath As String = File.ReadAllText(selectedFilePathTxt.Text, Encoding.UTF8)
-            Dim myJsonNode = JsonNode.Parse(selectedFilePath)
+            Dim invoiceJson As String = File.ReadAllText(selectedFilePathTxt.Text, Encoding.UTF8)
+            Dim myJsonNode = JsonNode.Parse(invoiceJson)
             res = JsonSerializer.Deserialize(Of TaxCollector.TaxCollectorInvoiceModel)(myJsonNode)
             ' A tax ID is made only when the file has none. Long.Parse throws on a non-numeric
             ' inno, and the Catch below turns that into Nothing.
@@ -110,12 +110,12 @@ line1:
         For z = 0 To ComboBox1.Items.Count - 1
 
             timer.Enabled = True
-            Call sendgrohy(z, e)
+            Call sendFolderFile(z, e)
             timer.Enabled = False
         Next
     End Sub
 
-    Private Sub sendgrohy(ByVal i As Int16, ByVal e As System.EventArgs)
+    Private Sub sendFolderFile(ByVal i As Int16, ByVal e As System.EventArgs)
         Dim filepath As String
         filepath = "d:\json\" + ComboBox1.Items.Item(i)
 

@@ -102,19 +102,18 @@ Public Class SettingFrm
             If Trim(EN(i)) = Trim(userNameTxt.Text) Then
                 EntryFrm.nam.Text = FA(i)
                 EntryFrm.nam.Refresh()
-                GoTo S
+                GoTo SaveSettings
             End If
         Next
-        ' The message only warns. Execution falls through to S, so an unregistered ID is still
-        ' saved.
+        ' The message only warns. Execution falls through to SaveSettings, so an unregistered ID is
+        ' still saved.
         MsgBox("این شناسه یکتا در نرم افزار کیمیا ثبت نشده است", MsgBoxStyle.OkOnly, "خروج از نرم افزار")
-S:
+SaveSettings:
 
         ' Edits the row GetOne returns, or adds a new one when there is none.
         Dim bl = New SettingBl()
-        Dim sr = New Setting()
+        Dim sr = bl.GetOne()
         Dim saved As Boolean
-        sr = bl.GetOne()
         If sr IsNot Nothing Then
             sr.IsSandBox = isSandBox.Checked
             sr.PrivateKey = privateKeyTxt.Text

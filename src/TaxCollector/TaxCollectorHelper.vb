@@ -47,8 +47,8 @@ Namespace TaxCollector
 
         ''' <summary>
         ''' userName is sent as fiscalId and as the GET_TOKEN username. privateKey is the PEM text
-        ''' that SignData reads on every call. isSandBox is the settings' sandbox flag: True takes the
-        ''' sandbox address, else the production one, both from My.Settings. isSelf takes the
+        ''' that SignData reads on every call. isSandBox is the settings' sandbox flag: True takes
+        ''' the sandbox address, else the production one, both from My.Settings. isSelf takes the
         ''' taxpayer's own API (self-tsp), else a trusted service provider's (tsp).
         ''' </summary>
         Public Sub New(UserName As String, PrivateKey As String, isSandBox As String, Optional isSelf As Boolean = True)

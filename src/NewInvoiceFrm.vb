@@ -27,13 +27,6 @@ Public Class NewInvoiceFrm
 line1:
     End Sub
     Public Sub button2_Click(sender As Object, e As EventArgs) Handles button2.Click
-        Dim filepath As String
-        If ComboBox1.Items.Count - 1 < 0 Then
-            filepath = ""
-        Else
-            filepath = "d:\json\" + ComboBox1.Items.Item(0)
-        End If
-
         ' The file is deleted first because WriteAllText below appends. This way it only ever
         ' holds one path.
         If My.Computer.FileSystem.FileExists("C:\fs\anvoice_akhar.txt") Then
